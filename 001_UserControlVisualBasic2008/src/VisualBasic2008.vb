@@ -104,9 +104,9 @@ Partial Public Class VisualBasic2008
         Dim msg As String = "BorderStyle: " & _
         If(m_borderstyle = BorderStyleConstants.FixedSingle, "FixedSingle", "None") & _
         Environment.NewLine & "EllipseColor: #" & _
-        String.Format("{0:x6}", m_ellipsecolor.ToArgb()).ToUpper.Substring(2) & _
+        String.Format("{0:x8}", m_ellipsecolor.ToArgb()).ToUpper.Substring(2) & _
         Environment.NewLine & "RectangleColor: #" & _
-        String.Format("{0:x6}", m_rectanglecolor.ToArgb()).ToUpper.Substring(2)
+        String.Format("{0:x8}", m_rectanglecolor.ToArgb()).ToUpper.Substring(2)
 
         MessageBox.Show(msg, APPTITLE, MessageBoxButtons.OK, MessageBoxIcon.Information)
     End Sub

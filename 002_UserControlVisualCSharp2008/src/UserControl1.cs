@@ -124,8 +124,8 @@ namespace UserControlVisualCSharp2008
 
             buf = 
                 "BorderStyle: " + lbstyle 
-                + Environment.NewLine + "EllipseColor: #" + string.Format("{0:x6}",m_ellipsecolor.ToArgb()).ToUpper().Substring(2)
-                + Environment.NewLine + "RectangleColor: #" + string.Format("{0:x6}",m_rectanglecolor.ToArgb()).ToUpper().Substring(2);
+                + Environment.NewLine + "EllipseColor: #" + string.Format("{0:x8}",m_ellipsecolor.ToArgb()).ToUpper().Substring(2)
+                + Environment.NewLine + "RectangleColor: #" + string.Format("{0:x8}",m_rectanglecolor.ToArgb()).ToUpper().Substring(2);
             MessageBox.Show(buf, APPTITLE,MessageBoxButtons.OK, MessageBoxIcon.Information);
         }//Display
 
