@@ -14,14 +14,9 @@ Public Class VisualBasic2008Tests
     <Fact>
     Public Sub PaintDrawsBlackOutlinesOnlyWithAFixedSingleBorder()
         Dim control As New VisualBasic2008 With {.RectangleColor = Color.Red, .EllipseColor = Color.Blue}
-        ' (99, 50) and (50, 99) lie on the frame, (50, 1) on the ellipse's outline.
-        Dim plain = Painted(control)
-        Assert.Equal({Color.Red.ToArgb(), Color.Red.ToArgb(), Color.Blue.ToArgb()},
-                     {plain.GetPixel(99, 50).ToArgb(), plain.GetPixel(50, 99).ToArgb(), plain.GetPixel(50, 1).ToArgb()})
+        Assert.Equal({Color.Red.ToArgb(), Color.Red.ToArgb(), Color.Blue.ToArgb()}, Outlines(Painted(control)))
         control.BorderStyle = BorderStyleConstants.FixedSingle
-        Dim bordered = Painted(control)
-        Assert.Equal({Color.Black.ToArgb(), Color.Black.ToArgb(), Color.Black.ToArgb()},
-                     {bordered.GetPixel(99, 50).ToArgb(), bordered.GetPixel(50, 99).ToArgb(), bordered.GetPixel(50, 1).ToArgb()})
+        Assert.Equal({Color.Black.ToArgb(), Color.Black.ToArgb(), Color.Black.ToArgb()}, Outlines(Painted(control)))
     End Sub
 
     <Fact>
@@ -82,6 +77,13 @@ Public Class VisualBasic2008Tests
         control.Size = bitmap.Size
         control.DrawToBitmap(bitmap, New Rectangle(Point.Empty, bitmap.Size))
         Return bitmap
+    End Function
+
+    ''' <summary>
+    ''' The colours at (99, 50) and (50, 99), which lie on the frame, and at (50, 1), on the ellipse's outline.
+    ''' </summary>
+    Private Shared Function Outlines(ByVal bitmap As Bitmap) As Integer()
+        Return {bitmap.GetPixel(99, 50).ToArgb(), bitmap.GetPixel(50, 99).ToArgb(), bitmap.GetPixel(50, 1).ToArgb()}
     End Function
 
     ''' <summary>

@@ -27,14 +27,9 @@ namespace UserControlVisualCSharp2008
         public void PaintDrawsBlackOutlinesOnlyWithAFixedSingleBorder()
         {
             VisualCSharp2008 control = new VisualCSharp2008 {RectangleColor = Color.Red, EllipseColor = Color.Blue};
-            // (99, 50) and (50, 99) lie on the frame, (50, 1) on the ellipse's outline.
-            Bitmap plain = Painted(control);
-            Assert.Equal(new[] {Color.Red.ToArgb(), Color.Red.ToArgb(), Color.Blue.ToArgb()},
-                         new[] {plain.GetPixel(99, 50).ToArgb(), plain.GetPixel(50, 99).ToArgb(), plain.GetPixel(50, 1).ToArgb()});
+            Assert.Equal(new[] {Color.Red.ToArgb(), Color.Red.ToArgb(), Color.Blue.ToArgb()}, Outlines(Painted(control)));
             control.BorderStyle = BorderStyleConstants.FixedSingle;
-            Bitmap bordered = Painted(control);
-            Assert.Equal(new[] {Color.Black.ToArgb(), Color.Black.ToArgb(), Color.Black.ToArgb()},
-                         new[] {bordered.GetPixel(99, 50).ToArgb(), bordered.GetPixel(50, 99).ToArgb(), bordered.GetPixel(50, 1).ToArgb()});
+            Assert.Equal(new[] {Color.Black.ToArgb(), Color.Black.ToArgb(), Color.Black.ToArgb()}, Outlines(Painted(control)));
         }
 
         [Fact]
@@ -103,6 +98,14 @@ namespace UserControlVisualCSharp2008
             control.Size = bitmap.Size;
             control.DrawToBitmap(bitmap, new Rectangle(Point.Empty, bitmap.Size));
             return bitmap;
+        }
+
+        /// <summary>
+        /// The colours at (99, 50) and (50, 99), which lie on the frame, and at (50, 1), on the ellipse's outline.
+        /// </summary>
+        private static int[] Outlines(Bitmap bitmap)
+        {
+            return new[] {bitmap.GetPixel(99, 50).ToArgb(), bitmap.GetPixel(50, 99).ToArgb(), bitmap.GetPixel(50, 1).ToArgb()};
         }
 
         /// <summary>
