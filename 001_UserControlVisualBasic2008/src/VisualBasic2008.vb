@@ -37,6 +37,8 @@ Partial Public Class VisualBasic2008
 
         e.Graphics.FillRectangle(brush, rectangle)
         e.Graphics.DrawRectangle(pen, rectangle)
+        brush.Dispose()
+        pen.Dispose()
 
         brush = New SolidBrush(m_ellipsecolor)
         If m_borderstyle = BorderStyleConstants.FixedSingle Then
@@ -48,6 +50,8 @@ Partial Public Class VisualBasic2008
         ' 99 and the ellipse spans 1 to 98.
         e.Graphics.FillEllipse(brush, rectangle.Left + 1, rectangle.Top + 1, rectangle.Right - 2, rectangle.Bottom - 2)
         e.Graphics.DrawEllipse(pen, rectangle.Left + 1, rectangle.Top + 1, rectangle.Right - 2, rectangle.Bottom - 2)
+        brush.Dispose()
+        pen.Dispose()
 
     End Sub
 

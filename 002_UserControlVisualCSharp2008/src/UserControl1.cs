@@ -156,6 +156,8 @@ namespace UserControlVisualCSharp2008
             // Draws the rectangle 
             e.Graphics.FillRectangle(brush, rect);
             e.Graphics.DrawRectangle(pen, rect);
+            brush.Dispose();
+            pen.Dispose();
 
             brush = new SolidBrush(m_ellipsecolor);
             
@@ -172,6 +174,8 @@ namespace UserControlVisualCSharp2008
             // Draws the ellipse 
             e.Graphics.FillEllipse(brush, rect.Left + 1, rect.Top + 1, rect.Right - 2, rect.Bottom - 2);
             e.Graphics.DrawEllipse(pen, rect.Left + 1, rect.Top + 1, rect.Right - 2, rect.Bottom - 2);
+            brush.Dispose();
+            pen.Dispose();
 
         }//OnPaint
 
