@@ -57,7 +57,7 @@ namespace UserControlVisualCSharp2008
             get {return m_borderstyle;}
             set
             {
-                if ((int)value < 0 || (int)value > 1) {return;}
+                if (value < BorderStyleConstants.None || value > BorderStyleConstants.FixedSingle) {return;}
                 m_borderstyle = value;
                 this.Invalidate();
             }
@@ -143,7 +143,7 @@ namespace UserControlVisualCSharp2008
 
             brush = new SolidBrush(m_rectanglecolor);
 
-            // Draws in pen with the color black if BorderStyle equals 1
+            // Draws in pen with the color black if BorderStyle is FixedSingle
             if (m_borderstyle == BorderStyleConstants.FixedSingle)
             {
                 pen = new Pen(Color.Black);
@@ -161,7 +161,7 @@ namespace UserControlVisualCSharp2008
 
             brush = new SolidBrush(m_ellipsecolor);
             
-            // Draws in pen with the color black if BorderStyle equals 1
+            // Draws in pen with the color black if BorderStyle is FixedSingle
             if (m_borderstyle == BorderStyleConstants.FixedSingle)
             {
                 pen = new Pen(Color.Black);
