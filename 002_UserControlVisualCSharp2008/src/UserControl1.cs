@@ -212,10 +212,7 @@ namespace UserControlVisualCSharp2008
         /// Inherits from ControlDesigner.
         /// </summary>
         /// <param name="properties">Properties to be removed from the designer properties window exposed by the control.</param>
-        protected
-            #region PostFilterProperties
-        override void PostFilterProperties(IDictionary properties)
-            #endregion
+        protected override void PostFilterProperties(IDictionary properties)
         {
             // Remove properties that are of no use
             properties.Remove("AccessibleDescription");
@@ -273,10 +270,7 @@ namespace UserControlVisualCSharp2008
         /// </summary>
         /// <param name="sender">default</param>
         /// <param name="e">default</param>
-        private
-             #region AboutBox
-        void AboutBox(object sender, System.EventArgs e)
-            #endregion
+        private void AboutBox(object sender, System.EventArgs e)
         {
             MessageBox.Show("Test",APPTITLE,MessageBoxButtons.OK,MessageBoxIcon.Asterisk);
         }//AboutBox
