@@ -116,14 +116,14 @@ namespace UserControlVisualCSharp2008
         [Description("Display helpstring")]
         public void Display()
         {
-            string lbstyle;
+            string borderStyleName;
             string buf;
 
             if (m_borderstyle == BorderStyleConstants.FixedSingle)
-            {lbstyle = "FixedSingle";} else {lbstyle = "None";}
+            {borderStyleName = "FixedSingle";} else {borderStyleName = "None";}
 
             buf = 
-                "BorderStyle: " + lbstyle 
+                "BorderStyle: " + borderStyleName 
                 + Environment.NewLine + "EllipseColor: #" + string.Format("{0:x8}",m_ellipsecolor.ToArgb()).ToUpper().Substring(2)
                 + Environment.NewLine + "RectangleColor: #" + string.Format("{0:x8}",m_rectanglecolor.ToArgb()).ToUpper().Substring(2);
             MessageBox.Show(buf, APPTITLE,MessageBoxButtons.OK, MessageBoxIcon.Information);
